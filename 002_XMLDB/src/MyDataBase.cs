@@ -189,7 +189,9 @@ namespace XMLDB
         public static string XmlSerializer<T>(T OBJ)
         {
             var sb = new StringBuilder();
-            var serializer = new XmlSerializer(typeof(T));
+            // Built for the runtime type, which names the store's file, so an object passed as its
+            // base type is written too.
+            var serializer = new XmlSerializer(OBJ == null ? typeof(T) : OBJ.GetType());
             var settings = new XmlWriterSettings();
             settings.Indent = true;
             settings.IndentChars = "    ";
@@ -333,10 +335,12 @@ namespace XMLDB
                 {
                     // key names both the child element to change and the property that supplies
                     // its new text; only that one field is rewritten in each matching record.
-                    XmlNode n = XnodeR.SelectSingleNode(key);
-                    // The new text comes from the passed object's own property, so the whole
-                    // object is looked up by its ObjKey and just this field is copied across.
-                    n.InnerText = ObjDef.GetKeyValue(key).ToString();
+                    // A field left out when stored (null then) is added to the record.
+                    XmlNode n = XnodeR.SelectSingleNode(key) ?? XnodeR.AppendChild(mydoc.CreateElement(key));
+                    // The new content is that field as the serializer wrote it for the passed
+                    // object, so it reads back as the same value; a field it leaves out (null now)
+                    // is left empty.
+                    n.InnerXml = NEWMYDOC.FirstChild.SelectSingleNode(key)?.InnerXml ?? "";
                     Rs += 1;
                 }
                 mydoc.Save(fn);

@@ -39,9 +39,11 @@ namespace XMLDB.Tests
             var t = NewTech("T1");
             Assert.Equal(1, MyDataBase.Insert(t));
             Assert.Equal(0, MyDataBase.Insert(t));
+            ModelBase derived = NewTech("T2");
+            Assert.Equal(1, MyDataBase.Insert(derived));
             var doc = new XmlDocument();
             doc.Load(Path.Combine(dir, "Tech.xml"));
-            Assert.Equal(1, doc.SelectNodes("/MyData/Tech").Count);
+            Assert.Equal(2, doc.SelectNodes("/MyData/Tech").Count);
             Assert.Equal(t.ObjKey, doc.SelectSingleNode("/MyData/Tech/ObjKey").InnerText);
         }
 
@@ -73,6 +75,16 @@ namespace XMLDB.Tests
 
             Assert.Equal(1, MyDataBase.Update(t));
             Assert.Equal(90m, MyDataBase.Select<Tech>("T1").MaxPWI);
+
+            var o = new Oven();
+            MyDataBase.Insert(o);
+            o.Name = "O1";
+            o.HaveBottomZone = true;
+            Assert.Equal(1, MyDataBase.Update(o, "Name"));
+            Assert.Equal(1, MyDataBase.Update(o, "HaveBottomZone"));
+            Assert.True(MyDataBase.Select<Oven>("O1").HaveBottomZone);
+            o.Name = null;
+            Assert.Equal(1, MyDataBase.Update(o, "Name"));
         }
 
         [Fact]
