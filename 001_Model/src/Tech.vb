@@ -49,7 +49,7 @@ Public Class Tech
         Dim ret As New Tech
         ret.type = Me.type
         ret.MaxPWI = Me.MaxPWI
-        Ret.IsCurr = Me.IsCurr
+        ret.IsCurr = Me.IsCurr
         ret.ObjKey = Me.ObjKey
         ret.Name = Me.Name
         ' A new list, so adding or removing items on the copy leaves the original's list
@@ -78,8 +78,7 @@ Public Class StringValue
         Dim tp = ev.GetType
         ' Throws if the value has no named field, for example an undefined number, or if the field
         ' lacks a StringValue attribute.
-        Dim temp = DirectCast(tp.GetField(ev.ToString).GetCustomAttributes(GetType(StringValue), False)(0), StringValue).Value
-        Return temp
+        Return DirectCast(tp.GetField(ev.ToString).GetCustomAttributes(GetType(StringValue), False)(0), StringValue).Value
     End Function
 End Class
 

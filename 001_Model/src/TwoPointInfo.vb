@@ -29,11 +29,10 @@ Public Class TwoPointInfo
     Public Function Clone() As AssistBase
         ' The cast only succeeds if the base clone is a TwoPointInfo, which the CreateInstance
         ' override below provides.
-        Dim ret = DirectCast(MyBase.Clone(), TwoPointInfo)
-        Return ret
+        Return DirectCast(MyBase.Clone(), TwoPointInfo)
     End Function
 
     Protected Overrides Function CreateInstance() As AssistBase
-        Return new TwoPointInfo
+        Return New TwoPointInfo
     End Function
 End Class
