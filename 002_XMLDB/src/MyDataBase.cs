@@ -92,7 +92,7 @@ namespace XMLDB
 
         private void CheckPath(string path)
         {
-            if ((!System.IO.Directory.Exists(path)))
+            if (!System.IO.Directory.Exists(path))
             {
                 System.IO.Directory.CreateDirectory(path);
             }
@@ -182,7 +182,6 @@ namespace XMLDB
             SUBSUBNODE.InnerXml = NEWMYDOC.FirstChild.InnerXml;
             node.AppendChild(SUBSUBNODE);
             mydoc.Save(fn);
-            p = null;
             return 1;
         }
 
@@ -242,7 +241,7 @@ namespace XMLDB
                 {
                     Objs.Add(XmlDeserialize<T>(n.OuterXml));
                 }
-                catch (Exception ex)
+                catch (Exception)
                 {
                 }
             }
@@ -280,7 +279,7 @@ namespace XMLDB
                     {
                         ol.Add(XmlDeserialize<T>(t.OuterXml));
                     }
-                    catch (Exception ex)
+                    catch (Exception)
                     {
                     }
                 }
@@ -390,7 +389,6 @@ namespace XMLDB
         /// </summary>
         public T GetObject(string[] values)
         {
-            var obj = this.obj;
             int i = 0;
             while (i < info.Length)
             {
@@ -406,15 +404,15 @@ namespace XMLDB
                     else if (t == typeof(int[]))
                     {
                         var vI = new int[valueSp.Length];
-                        for (int index = 0, loopTo = vI.Length - 1; index <= loopTo; index++)
-                            vI[index] = int.Parse((valueSp[index]));
+                        for (int index = 0; index < vI.Length; index++)
+                            vI[index] = int.Parse(valueSp[index]);
                         info[i].SetValue(obj, vI, null);
                     }
                     else if (t == typeof(float[]))
                     {
                         var vF = new float[valueSp.Length];
-                        for (int index = 0, loopTo1 = vF.Length - 1; index <= loopTo1; index++)
-                            vF[index] = float.Parse((valueSp[index]));
+                        for (int index = 0; index < vF.Length; index++)
+                            vF[index] = float.Parse(valueSp[index]);
                         info[i].SetValue(obj, vF, null);
                     }
                 }
@@ -455,15 +453,13 @@ namespace XMLDB
 
             ObjName = objtype.Name;
             info = objtype.GetProperties();
-            int i;
             // One slot for each public property; cols holds property names and values their text
             // forms.
-            cols = new string[info.Length - 1 + 1];
-            values = new string[info.Length - 1 + 1];
-            int loopTo = info.Length - 1;
-            for (i = 0; i <= loopTo; i++)
+            cols = new string[info.Length];
+            values = new string[info.Length];
+            for (int i = 0; i < info.Length; i++)
             {
-                cols[i] = (info[i].Name);
+                cols[i] = info[i].Name;
                 string v = "";
                 // values stay null when there is no object.
                 if (obj != null)
@@ -480,15 +476,12 @@ namespace XMLDB
                                 string[] so = objtype.GetProperty(cols[i]).GetValue(obj, null) as string[];
                                 if (so != null)
                                 {
-                                    string s;
-                                    string[] loopTo1 = so;
-                                    foreach (string so1 in loopTo1)
+                                    foreach (string s in so)
                                     {
-                                        s = so1;
                                         // Array items are joined with commas and the trailing
                                         // comma is trimmed, so [1,2,3] gives "1,2,3" and an empty
                                         // array gives "".
-                                        v = Conversions.ToString(v + s + ",");
+                                        v = v + s + ",";
                                     }
 
                                     v = v.TrimEnd(',');
@@ -499,12 +492,9 @@ namespace XMLDB
                                 int[] so = objtype.GetProperty(cols[i]).GetValue(obj, null) as int[];
                                 if (so != null)
                                 {
-                                    int s;
-                                    var loopTo2 = so;
-                                    foreach (int s1 in loopTo2)
+                                    foreach (int s in so)
                                     {
-                                        s = s1;
-                                        v = Conversions.ToString(v + s + ",");
+                                        v = v + s + ",";
                                     }
 
                                     v = v.TrimEnd(',');
@@ -515,12 +505,9 @@ namespace XMLDB
                                 float[] so = objtype.GetProperty(cols[i]).GetValue(obj, null) as float[];
                                 if (so != null)
                                 {
-                                    float s;
-                                    var loopTo3 = so;
-                                    foreach (float s1 in loopTo3)
+                                    foreach (float s in so)
                                     {
-                                        s = s1;
-                                        v = Conversions.ToString(v + s + ",");
+                                        v = v + s + ",";
                                     }
 
                                     v = v.TrimEnd(',');
@@ -544,8 +531,7 @@ namespace XMLDB
         /// </summary>
         public object GetKeyValue(string col)
         {
-            object dd = objtype.GetProperty(col).GetValue(obj, null);
-            return dd;
+            return objtype.GetProperty(col).GetValue(obj, null);
         }
     }
 }
