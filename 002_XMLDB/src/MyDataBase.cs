@@ -321,11 +321,11 @@ namespace XMLDB
             var ObjDef = new ObjectPara<T>(obj);
             string fn = MyDataBase.DATAPATH + "\\" + ObjDef.ObjName + ".xml";
             var mydoc = ReadFile(fn);
-            string oo = Conversions.ToString(ObjDef.GetKeyValue(ObjectKey));
+            string objKey = Conversions.ToString(ObjDef.GetKeyValue(ObjectKey));
             var node = mydoc.SelectSingleNode(Myroot);
 
             int Rs = 0;
-            var tl = node.SelectNodes(GetXpath(ObjDef.ObjName, oo, "ObjKey"));
+            var tl = node.SelectNodes(GetXpath(ObjDef.ObjName, objKey, "ObjKey"));
             if (tl != null && tl.Count > 0)
             {
                 var NEWMYDOC = new XmlDocument();
