@@ -330,16 +330,16 @@ namespace XMLDB
             {
                 var NEWMYDOC = new XmlDocument();
                 NEWMYDOC.LoadXml(XmlSerializer(obj));
+                // The new content is that field as the serializer wrote it for the passed object,
+                // so it reads back as the same value; a field it leaves out (null now) is left empty.
+                string field = NEWMYDOC.FirstChild.SelectSingleNode(key)?.InnerXml ?? "";
                 foreach (XmlNode XnodeR in tl)
                 {
                     // key names both the child element to change and the property that supplies
                     // its new text; only that one field is rewritten in each matching record.
                     // A field left out when stored (null then) is added to the record.
                     XmlNode n = XnodeR.SelectSingleNode(key) ?? XnodeR.AppendChild(mydoc.CreateElement(key));
-                    // The new content is that field as the serializer wrote it for the passed
-                    // object, so it reads back as the same value; a field it leaves out (null now)
-                    // is left empty.
-                    n.InnerXml = NEWMYDOC.FirstChild.SelectSingleNode(key)?.InnerXml ?? "";
+                    n.InnerXml = field;
                     Rs += 1;
                 }
                 mydoc.Save(fn);
